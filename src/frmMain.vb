@@ -183,16 +183,17 @@ Public Class frmMain
             Array.ConstrainedCopy(hstArray, newBegin, namePlanet, 0, newEnd)
             Array.ConstrainedCopy(hstArray, newBegin + newEnd, otherStuff, 0, fileSize - newBegin - newEnd)
 
-            ' change the ID in the planet byte array
+            ' change the ID in the planet byte array to namePlanet's, and namePlanet's to planet's
             Dim i2 As Integer
+            Dim planetID As Integer = (planet(2) + planet(3) * 256) And 1023
             ' The top two bits of the word are kept and the ID goes in the low bits. Example:
             ' &HC008 with ID 22 becomes &HC016.
-            i2 = ((planet(2) + planet(3) * 256) And &HC000) + txtNewPlanetID.Text
+            i2 = ((planet(2) + planet(3) * 256) And &HC000) + ((namePlanet(2) + namePlanet(3) * 256) And 1023)
             planet(2) = i2 Mod &H100
             planet(3) = Int(i2 / &H100)
 
             ' change the ID in the namePlanet byte array
-            i2 = ((namePlanet(2) + namePlanet(3) * 256) And &HC000) + txtOldPlanetID.Text
+            i2 = ((namePlanet(2) + namePlanet(3) * 256) And &HC000) + planetID
             namePlanet(2) = i2 Mod &H100
             namePlanet(3) = Int(i2 / &H100)
 

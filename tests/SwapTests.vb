@@ -64,6 +64,7 @@ Public Class SwapTests
     ' keeps its ID, and the fleet and waypoint go to the other planet at its coordinates.
     <Theory>
     <InlineData("8", "22")>
+    <InlineData("22", "8")>
     Public Sub SwapExchangesThePlanets(oldID As String, newID As String)
         WriteGame()
         Assert.Equal("Complete", Swap(game & ".HST", oldID, newID))
