@@ -12,7 +12,7 @@ Public Class frmMain
         Dim filename As String = txtHstFilename.Text
         ' The .hst and .xy files share one base name, so a trailing ".hst" in any letter case is
         ' stripped before both extensions are added back.
-        If filename.Substring(filename.Length - 4).ToUpper = ".HST" Then
+        If filename.Length >= 4 AndAlso filename.Substring(filename.Length - 4).ToUpper = ".HST" Then
             filename = filename.Substring(0, filename.Length - 4)
         End If
 
