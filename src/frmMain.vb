@@ -33,10 +33,10 @@ Public Class frmMain
 
         Dim xy(,), xyFile
         Dim planets As Long
-        Dim year, maxYear As Integer
+        Dim firstX, maxY As Integer
         Dim xyArray() As Byte  ' holds the data from the xy file
-        Dim xyEndYear As Integer
-        Dim xyStartYear As Integer
+        Dim minY As Integer
+        Dim maxX As Integer
         Dim i As Integer, parameter
         Dim currIndex As Integer
         Dim planetData As UInt32
@@ -65,23 +65,23 @@ Public Class frmMain
                     ' added to the previous planet's column 0, and the first planet starts from
                     ' 1000. For 3077 that gives 1000 + 5 = 1005.
                     xy(i, 0) = 1000 + (planetData And 2 ^ 10 - 1)
-                    year = xy(i, 0)
-                    xyStartYear = xy(i, 0)
-                Else    ' find the start year number 
+                    firstX = xy(i, 0)
+                    maxX = xy(i, 0)
+                Else    ' find the largest x
                     xy(i, 0) = xy(i - 1, 0) + (planetData And 2 ^ 10 - 1)
-                    If xyStartYear < xy(i, 0) Then
-                        xyStartYear = xy(i, 0)
+                    If maxX < xy(i, 0) Then
+                        maxX = xy(i, 0)
                     End If
                 End If
 
                 ' Bits 10 to 21 are a 12-bit value. For 3077 that is 3072 / 1024 = 3, exact
                 ' because the low bits are masked off.
                 xy(i, 1) = (planetData And &H3FFC00) / 2 ^ 10
-                If xyEndYear > xy(i, 1) Then
-                    xyEndYear = xy(i, 1)
+                If minY > xy(i, 1) Then
+                    minY = xy(i, 1)
                 End If
-                If maxYear < xy(i, 1) Then    ' find the maximum year number
-                    maxYear = xy(i, 1)
+                If maxY < xy(i, 1) Then    ' find the largest y
+                    maxY = xy(i, 1)
                 End If
             Next
         Catch ex As Exception
