@@ -37,7 +37,7 @@ Public Class frmMain
         Dim xyArray() As Byte  ' holds the data from the xy file
         Dim minY As Integer
         Dim maxX As Integer
-        Dim i As Integer, parameter
+        Dim i As Integer, recordType
         Dim currIndex As Integer
         Dim planetData As UInt32
 
@@ -97,8 +97,8 @@ Public Class frmMain
             ' and the high 6 bits are the type. Example: 05 34 gives &H3405, which is length 5 and
             ' type 13.
             moveLength = (hstArray(index) + hstArray(index + 1) * 256) Mod 1024
-            parameter = Int((hstArray(index) + hstArray(index + 1) * 256) / 1024)
-            Select Case parameter
+            recordType = Int((hstArray(index) + hstArray(index + 1) * 256) / 1024)
+            Select Case recordType
                 Case 13 'set production queue
                     ' These three Cases compare IDs with the text boxes, relying on implicit
                     ' string-to-number conversion. The same text is also used directly as a row
