@@ -23,8 +23,8 @@ Public Class frmMain
         hst.Read(hstArray, 0, hst.Length)
         hst.Close()
 
-        Dim oldBegin, oldEnd As Integer
-        Dim newBegin, newEnd As Integer
+        Dim oldBegin, oldLength As Integer
+        Dim newBegin, newLength As Integer
         Dim moveLength
         Dim planet() As Byte
         Dim temp As Integer
@@ -106,11 +106,11 @@ Public Class frmMain
                     planetID13 = (hstArray(index + 2) + hstArray(index + 3) * 256) And 1023
                     If planetID13 = txtOldPlanetID.Text Then
                         oldBegin = index
-                        oldEnd = moveLength + 2
+                        oldLength = moveLength + 2
                     End If
                     If planetID13 = txtNewPlanetID.Text Then
                         newBegin = index
-                        newEnd = moveLength + 2
+                        newLength = moveLength + 2
                     End If
                 Case 16
                     planetID16 = (hstArray(index + 2 + 6) + hstArray(index + 2 + 7) * 256) And 1023
@@ -157,31 +157,30 @@ Public Class frmMain
             index = index + 2 + moveLength
         End While
 
-        ' This puts the earlier record first. The *End values are whole record lengths, header
-        ' included.
+        ' This puts the earlier record first. The lengths are of whole records, header included.
         If oldBegin > newBegin Then
             temp = oldBegin
             oldBegin = newBegin
             newBegin = temp
 
-            temp = oldEnd
-            oldEnd = newEnd
-            newEnd = temp
+            temp = oldLength
+            oldLength = newLength
+            newLength = temp
         End If
 
         ' Zero means "not found", so both records must have been seen at a nonzero offset.
         If oldBegin > 0 And newBegin > 0 Then
             ' copy the section between the elements
             Dim newHstArray(oldBegin - 1) As Byte
-            ReDim planet(oldEnd - 1)
-            Dim changeParameters(newBegin - oldBegin - oldEnd - 1) As Byte
-            Dim namePlanet(newEnd - 1) As Byte
-            Dim otherStuff(fileSize - newBegin - newEnd - 1) As Byte
+            ReDim planet(oldLength - 1)
+            Dim changeParameters(newBegin - oldBegin - oldLength - 1) As Byte
+            Dim namePlanet(newLength - 1) As Byte
+            Dim otherStuff(fileSize - newBegin - newLength - 1) As Byte
             Array.ConstrainedCopy(hstArray, 0, newHstArray, 0, oldBegin)
-            Array.ConstrainedCopy(hstArray, oldBegin, planet, 0, oldEnd)
-            Array.ConstrainedCopy(hstArray, oldBegin + oldEnd, changeParameters, 0, newBegin - oldBegin - oldEnd)
-            Array.ConstrainedCopy(hstArray, newBegin, namePlanet, 0, newEnd)
-            Array.ConstrainedCopy(hstArray, newBegin + newEnd, otherStuff, 0, fileSize - newBegin - newEnd)
+            Array.ConstrainedCopy(hstArray, oldBegin, planet, 0, oldLength)
+            Array.ConstrainedCopy(hstArray, oldBegin + oldLength, changeParameters, 0, newBegin - oldBegin - oldLength)
+            Array.ConstrainedCopy(hstArray, newBegin, namePlanet, 0, newLength)
+            Array.ConstrainedCopy(hstArray, newBegin + newLength, otherStuff, 0, fileSize - newBegin - newLength)
 
             ' change the ID in the planet byte array to namePlanet's, and namePlanet's to planet's
             Dim i2 As Integer
