@@ -171,38 +171,38 @@ Public Class frmMain
         ' Zero means "not found", so both records must have been seen at a nonzero offset.
         If oldBegin > 0 And newBegin > 0 Then
             ' copy the section between the elements
-            Dim newHstArray(oldBegin - 1) As Byte
+            Dim beforePlanets(oldBegin - 1) As Byte
             ReDim planet(oldLength - 1)
-            Dim changeParameters(newBegin - oldBegin - oldLength - 1) As Byte
-            Dim namePlanet(newLength - 1) As Byte
-            Dim otherStuff(fileSize - newBegin - newLength - 1) As Byte
-            Array.ConstrainedCopy(hstArray, 0, newHstArray, 0, oldBegin)
+            Dim betweenPlanets(newBegin - oldBegin - oldLength - 1) As Byte
+            Dim newPlanet(newLength - 1) As Byte
+            Dim afterPlanets(fileSize - newBegin - newLength - 1) As Byte
+            Array.ConstrainedCopy(hstArray, 0, beforePlanets, 0, oldBegin)
             Array.ConstrainedCopy(hstArray, oldBegin, planet, 0, oldLength)
-            Array.ConstrainedCopy(hstArray, oldBegin + oldLength, changeParameters, 0, newBegin - oldBegin - oldLength)
-            Array.ConstrainedCopy(hstArray, newBegin, namePlanet, 0, newLength)
-            Array.ConstrainedCopy(hstArray, newBegin + newLength, otherStuff, 0, fileSize - newBegin - newLength)
+            Array.ConstrainedCopy(hstArray, oldBegin + oldLength, betweenPlanets, 0, newBegin - oldBegin - oldLength)
+            Array.ConstrainedCopy(hstArray, newBegin, newPlanet, 0, newLength)
+            Array.ConstrainedCopy(hstArray, newBegin + newLength, afterPlanets, 0, fileSize - newBegin - newLength)
 
-            ' change the ID in the planet byte array to namePlanet's, and namePlanet's to planet's
+            ' change the ID in the planet byte array to newPlanet's, and newPlanet's to planet's
             Dim i2 As Integer
             Dim planetID As Integer = (planet(2) + planet(3) * 256) And 1023
             ' The top two bits of the word are kept and the ID goes in the low bits. Example:
             ' &HC008 with ID 22 becomes &HC016.
-            i2 = ((planet(2) + planet(3) * 256) And &HC000) + ((namePlanet(2) + namePlanet(3) * 256) And 1023)
+            i2 = ((planet(2) + planet(3) * 256) And &HC000) + ((newPlanet(2) + newPlanet(3) * 256) And 1023)
             planet(2) = i2 Mod &H100
             planet(3) = Int(i2 / &H100)
 
-            ' change the ID in the namePlanet byte array
-            i2 = ((namePlanet(2) + namePlanet(3) * 256) And &HC000) + planetID
-            namePlanet(2) = i2 Mod &H100
-            namePlanet(3) = Int(i2 / &H100)
+            ' change the ID in the newPlanet byte array
+            i2 = ((newPlanet(2) + newPlanet(3) * 256) And &HC000) + planetID
+            newPlanet(2) = i2 Mod &H100
+            newPlanet(3) = Int(i2 / &H100)
 
             ' The two records change places, and the total length is unchanged, so hstArray is
             ' overwritten in place.
-            Array.ConstrainedCopy(newHstArray, 0, hstArray, 0, newHstArray.Length)
-            Array.ConstrainedCopy(namePlanet, 0, hstArray, newHstArray.Length, namePlanet.Length)
-            Array.ConstrainedCopy(changeParameters, 0, hstArray, newHstArray.Length + namePlanet.Length, changeParameters.Length)
-            Array.ConstrainedCopy(planet, 0, hstArray, newHstArray.Length + namePlanet.Length + changeParameters.Length, planet.Length)
-            Array.ConstrainedCopy(otherStuff, 0, hstArray, newHstArray.Length + namePlanet.Length + changeParameters.Length + planet.Length, otherStuff.Length)
+            Array.ConstrainedCopy(beforePlanets, 0, hstArray, 0, beforePlanets.Length)
+            Array.ConstrainedCopy(newPlanet, 0, hstArray, beforePlanets.Length, newPlanet.Length)
+            Array.ConstrainedCopy(betweenPlanets, 0, hstArray, beforePlanets.Length + newPlanet.Length, betweenPlanets.Length)
+            Array.ConstrainedCopy(planet, 0, hstArray, beforePlanets.Length + newPlanet.Length + betweenPlanets.Length, planet.Length)
+            Array.ConstrainedCopy(afterPlanets, 0, hstArray, beforePlanets.Length + newPlanet.Length + betweenPlanets.Length + planet.Length, afterPlanets.Length)
         End If
 
         ' Save changes
