@@ -183,18 +183,18 @@ Public Class frmMain
             Array.ConstrainedCopy(hstArray, newBegin + newLength, afterPlanets, 0, fileSize - newBegin - newLength)
 
             ' change the ID in the planet byte array to newPlanet's, and newPlanet's to planet's
-            Dim i2 As Integer
+            Dim idWord As Integer
             Dim planetID As Integer = (planet(2) + planet(3) * 256) And 1023
             ' The top two bits of the word are kept and the ID goes in the low bits. Example:
             ' &HC008 with ID 22 becomes &HC016.
-            i2 = ((planet(2) + planet(3) * 256) And &HC000) + ((newPlanet(2) + newPlanet(3) * 256) And 1023)
-            planet(2) = i2 Mod &H100
-            planet(3) = Int(i2 / &H100)
+            idWord = ((planet(2) + planet(3) * 256) And &HC000) + ((newPlanet(2) + newPlanet(3) * 256) And 1023)
+            planet(2) = idWord Mod &H100
+            planet(3) = Int(idWord / &H100)
 
             ' change the ID in the newPlanet byte array
-            i2 = ((newPlanet(2) + newPlanet(3) * 256) And &HC000) + planetID
-            newPlanet(2) = i2 Mod &H100
-            newPlanet(3) = Int(i2 / &H100)
+            idWord = ((newPlanet(2) + newPlanet(3) * 256) And &HC000) + planetID
+            newPlanet(2) = idWord Mod &H100
+            newPlanet(3) = Int(idWord / &H100)
 
             ' The two records change places, and the total length is unchanged, so hstArray is
             ' overwritten in place.
