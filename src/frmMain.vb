@@ -38,7 +38,6 @@ Public Class frmMain
         Dim minY As Integer
         Dim maxX As Integer
         Dim i As Integer, recordType
-        Dim currIndex As Integer
         Dim planetData As UInt32
 
         Try
@@ -92,7 +91,6 @@ Public Class frmMain
         ' look for intances of the planet
         index = 0
         While index < fileSize - 2
-            currIndex = 0
             ' Each record starts with a little-endian word: the low 10 bits are the payload length
             ' and the high 6 bits are the type. Example: 05 34 gives &H3405, which is length 5 and
             ' type 13.
